@@ -97,7 +97,7 @@ Public Class Form1
             "Hello there! How can I help you today?",
             "Hi! What's on your mind today?"
         }},
-        {"Hi", {
+        {"\bHi\b", {
             "Hi! How are you feeling today?",
             "Hello! I'm here to listen."
         }},
@@ -208,7 +208,7 @@ Public Class Form1
         ' --- Handle history export ---
         If Regex.IsMatch(input, "export chat", RegexOptions.IgnoreCase) Then
             Dim exportPath = "chat_export.html"
-            Dim htmlLog = "<html><body><h2>Eliza Conversation Log</h2><pre>" & File.ReadAllText(logFilePath) & "</pre></body></html>"
+            Dim htmlLog = "<html><body><h2>Eliza Conversation Log</h2><pre>" & Net.WebUtility.HtmlEncode(File.ReadAllText(logFilePath)) & "</pre></body></html>"
             File.WriteAllText(exportPath, htmlLog)
             Return "Chat exported to HTML file."
         End If

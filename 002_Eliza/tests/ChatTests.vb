@@ -44,6 +44,7 @@ Public Class ChatTests
                 "Why do you think you love your sister?", "What has your sister done to make you feel that way?"})
             Assert.Equal($"You: I love my sister{Environment.NewLine}Eliza: {reply}{Environment.NewLine}{Environment.NewLine}", Output(form))
             Assert.Equal("", form.Controls("txtInput").Text)
+            Assert.DoesNotContain(Send(form, "this is nothing"), {"Hi! How are you feeling today?", "Hello! I'm here to listen."})
         End Using
     End Sub
 
