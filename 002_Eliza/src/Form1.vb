@@ -12,11 +12,7 @@ Imports System.Windows.Forms.DataVisualization.Charting
 Public Class Form1
     Dim rand As New Random()
     Dim synthesizer As New SpeechSynthesizer()
-    ''' <summary>
-    ''' FromUser is filled from whether an emotion was detected, so it marks emotional entries, not
-    ''' who spoke.
-    ''' </summary>
-    Dim memory As New List(Of (Text As String, Time As Date, FromUser As Boolean, Mood As String))
+    Dim memory As New List(Of (Text As String, Time As Date, IsEmotional As Boolean, Mood As String))
     Dim userName As String = ""
     Dim nameFilePath As String = "username.txt"
     Dim logFilePath As String = "conversation_log.txt"
@@ -186,7 +182,7 @@ Public Class Form1
         End If
 
         ' --- Handle memory ---
-        memory = memory.Where(Function(m) m.FromUser OrElse DateDiff(DateInterval.Minute, m.Time, DateTime.Now) < 10).ToList()
+        memory = memory.Where(Function(m) m.IsEmotional OrElse DateDiff(DateInterval.Minute, m.Time, DateTime.Now) < 10).ToList()
 
         ' --- Handle mood chart ---
         If Regex.IsMatch(input, "show mood chart", RegexOptions.IgnoreCase) Then
@@ -268,7 +264,7 @@ Public Class Form1
 
         ' If nothing matched, maybe refer to a past memory
         If memory.Count > 0 Then
-            Dim emotionalMemories = memory.Where(Function(m) m.FromUser).ToList()
+            Dim emotionalMemories = memory.Where(Function(m) m.IsEmotional).ToList()
             ' Emotional entries are preferred. Any entry is used only when none are emotional.
             Dim pick = If(emotionalMemories.Any(), emotionalMemories(rand.Next(emotionalMemories.Count)), memory(rand.Next(memory.Count)))
             Dim memoryPrompts As String() = {
