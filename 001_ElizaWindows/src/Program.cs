@@ -12,10 +12,7 @@ namespace Eliza.Windows
         public static void Main(string[] args)
         {
             // Run blocks until the main form closes.
-            new Eto.Forms.Application(Eto.Platforms.WinForms)
-            {
-
-            }.Run(new MainForm());
+            new Eto.Forms.Application(Eto.Platforms.WinForms).Run(new MainForm());
         }
     }
 }
